@@ -29,7 +29,7 @@ Public Class Form1
         loReader = New System.IO.StreamReader(Me.GetType().Assembly.GetManifestResourceStream(lFilename))
 
         'Lets write it some place while using the original file name
-        loWriter = New System.IO.StreamWriter(System.IO.File.Open(lPath & "\help.html", IO.FileMode.OpenOrCreate))
+        loWriter = New System.IO.StreamWriter(System.IO.File.Open(System.IO.Path.Combine(lPath, "help.html"), IO.FileMode.OpenOrCreate))
 
         'Write the file to disk
         loWriter.Write(loReader.ReadToEnd())
@@ -38,7 +38,7 @@ Public Class Form1
         loWriter.Close()
 
         'Viola! We have a file, now we can launch it.
-        System.Diagnostics.Process.Start("IEXPLORE.EXE", lPath & "\help.html")
+        System.Diagnostics.Process.Start("IEXPLORE.EXE", System.IO.Path.Combine(lPath, "help.html"))
     End Function
 
     <STAThread()> _
