@@ -29,10 +29,11 @@ Public Class Form1
         loReader = New System.IO.StreamReader(Me.GetType().Assembly.GetManifestResourceStream(lFilename))
 
         'Lets write it some place while using the original file name
-        loWriter = New System.IO.StreamWriter(System.IO.File.Open(System.IO.Path.Combine(lPath, "help.html"), IO.FileMode.OpenOrCreate))
+        loWriter = New System.IO.StreamWriter(System.IO.File.Open(System.IO.Path.Combine(lPath, "help.html"), IO.FileMode.Create))
 
         'Write the file to disk
         loWriter.Write(loReader.ReadToEnd())
+        loReader.Close()
 
         ' Closing flushes the text to disk before the browser is started on the file.
         loWriter.Close()

@@ -5,7 +5,7 @@ Public Class HelpTest
         Dim lRoot = System.IO.Path.GetFullPath(System.IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", ".."))
         Dim lBin = System.IO.Path.Combine(lRoot, "src", "bin", "Debug", "net48")
         Dim lHelp = System.IO.Path.Combine(lBin, "help.html")
-        System.IO.File.Delete(lHelp)
+        System.IO.File.WriteAllText(lHelp, New String("x"c, 1000))
 
         Dim loInfo As New System.Diagnostics.ProcessStartInfo("xvfb-run")
         loInfo.ArgumentList.Add("-a")
