@@ -39,7 +39,7 @@ Public Class Form1
         loWriter.Close()
 
         'Viola! We have a file, now we can launch it.
-        System.Diagnostics.Process.Start("IEXPLORE.EXE", System.IO.Path.Combine(lPath, "help.html"))
+        System.Diagnostics.Process.Start("IEXPLORE.EXE", """" & System.IO.Path.Combine(lPath, "help.html") & """")
     End Function
 
     <STAThread()> _

@@ -3,7 +3,9 @@ Public Class HelpTest
     <Fact>
     Public Sub StartOpensEmbeddedHelpInBrowser()
         Dim lRoot = System.IO.Path.GetFullPath(System.IO.Path.Combine(AppContext.BaseDirectory, "..", "..", "..", ".."))
-        Dim lBin = System.IO.Path.Combine(lRoot, "src", "bin", "Debug", "net48")
+        Dim lBin = System.IO.Path.Combine(AppContext.BaseDirectory, "program folder")
+        System.IO.Directory.CreateDirectory(lBin)
+        System.IO.File.Copy(System.IO.Path.Combine(lRoot, "src", "bin", "Debug", "net48", "Embedded.exe"), System.IO.Path.Combine(lBin, "Embedded.exe"), True)
         Dim lHelp = System.IO.Path.Combine(lBin, "help.html")
         System.IO.File.WriteAllText(lHelp, New String("x"c, 1000))
 
