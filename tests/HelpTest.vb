@@ -13,6 +13,8 @@ Public Class HelpTest
         loInfo.ArgumentList.Add("-a")
         loInfo.ArgumentList.Add("-e")
         loInfo.ArgumentList.Add("/dev/stderr")
+        loInfo.ArgumentList.Add("-s")
+        loInfo.ArgumentList.Add("-noreset")
         loInfo.ArgumentList.Add("mono")
         loInfo.ArgumentList.Add(System.IO.Path.Combine(lBin, "Embedded.exe"))
         loInfo.Environment("PATH") = System.IO.Path.Combine(lRoot, "stubs") & ":" & Environment.GetEnvironmentVariable("PATH")
