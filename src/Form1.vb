@@ -14,7 +14,7 @@ Public Class Form1
         Test()
     End Sub
 
-    Private Function Test()
+    Private Sub Test()
 
         Dim lFilename As String
         Dim loWriter As System.IO.StreamWriter
@@ -40,7 +40,7 @@ Public Class Form1
 
         'Viola! We have a file, now we can launch it.
         System.Diagnostics.Process.Start("IEXPLORE.EXE", """" & System.IO.Path.Combine(lPath, "help.html") & """")
-    End Function
+    End Sub
 
     <STAThread()> _
     Public Shared Sub Main()
